@@ -1,0 +1,279 @@
+namespace EarthQuake.MapModule.ViewModels
+{
+    using System;
+    using System.Collections.Generic;
+    using System.Collections.ObjectModel;
+    using System.ComponentModel.Composition;
+    using System.Linq;
+    using System.Windows;
+
+    using Microsoft.Practices.Prism.Events;
+    using Microsoft.Practices.Prism.Commands;
+    using Microsoft.Practices.Prism.ViewModel;
+
+    using Microsoft.Maps.MapControl.WPF;
+    using Microsoft.Maps.MapControl.WPF.Design;
+
+    using EarthQuake.Infrastructure;
+    using EarthQuake.Infrastructure.Events.Composite;
+    using EarthQuake.Shared;
+    
+    [PartCreationPolicy(CreationPolicy.Shared)]
+    [Export(typeof(MapViewModel))]
+    public class MapViewModel : ViewModelBase
+    {
+        #region Instance Variables
+
+        private readonly IEventAggregator _eventAggregator;
+        
+        private readonly LocationConverter _locationConverter;
+        
+        private Location _location;
+        private Location _defaultLocation;
+
+        private MapMode _mapMode;
+        private string _selectedMapMode;
+        private readonly Dictionary<string, MapMode> _mapModes;
+
+        private ObservableCollection<Earthquake> _earthquakeLocations;
+        private Earthquake _selectedQuake;
+
+        private double _zoomLevel;
+
+        private string _quakeText;
+        private string _quakePosition;
+        private DelegateCommand<object> _pinMouseOverCommand;
+        private DelegateCommand<string> _mapNavigationCommand;
+        #endregion
+
+        #region Properties
+
+        #region Commands
+
+        public DelegateCommand<object> PinMouseOverCommand
+        {
+            get { return _pinMouseOverCommand; }
+        }
+
+        public DelegateCommand<string> MapNavigationCommand 
+        {
+            get { return _mapNavigationCommand; }
+        }
+
+        #endregion
+
+        #region Map Properties
+
+        public Location MapCentreLocation
+        {
+            get 
+            { 
+                if(_location == null)
+                    _location = _defaultLocation;
+
+                return _location;              
+            }
+            set 
+            { 
+                _location = value;
+                _eventAggregator.GetEvent<LocationUpdatedEvent>().Publish(new MapLocation() { Latitude = value.Latitude, Longitude = value.Longitude });
+
+                RaisePropertyChanged("MapCentreLocation");
+            }
+        }
+
+        public double ZoomLevel
+        {
+            get 
+            {
+                if( (_zoomLevel < 1))
+                    _zoomLevel = 5;
+
+                return Math.Ceiling(_zoomLevel);
+            }
+            set 
+            {
+                _zoomLevel = value;
+                RaisePropertyChanged("ZoomLevel");
+            }
+        }
+
+        public ObservableCollection<Earthquake> EarthquakeLocations
+        {
+            get { return _earthquakeLocations; }
+        }
+
+        public IEnumerable<string> MapModes
+        {
+            get { return new[] { "Aerial With Lables", "Aerial", "Road" }; }
+        }
+
+        public string SelectedMapMode
+        {
+            get 
+            {
+                if (string.IsNullOrEmpty(_selectedMapMode))
+                    _selectedMapMode = MapModes.ElementAtOrDefault(0);
+
+                return _selectedMapMode; 
+            }
+            set 
+            {
+                _selectedMapMode = value;
+                RaisePropertyChanged("SelectedMapMode");
+                RaisePropertyChanged("MapMode");
+            }
+        }
+
+        #endregion
+
+        #region Earthquake Location Properties
+
+        public Earthquake SelectedQuake
+        {
+            get { return _selectedQuake; }
+            set 
+            { 
+                _selectedQuake = value;
+                RaisePropertyChanged("SelectedQuake");
+                RaisePropertyChanged("IsQuakeDetailPopupOpen");
+            }
+        }
+
+        public bool IsQuakeDetailPopupOpen
+        {
+            get { return _selectedQuake != null; }
+        }
+
+        #endregion
+
+        public MapMode MapMode
+        {
+            get 
+            {
+                MapMode mode;
+                var selectedMode = SelectedMapMode;
+
+                if (selectedMode == MapModes.ElementAtOrDefault(1))
+                    mode = new AerialMode(false);
+                else if (selectedMode == MapModes.ElementAtOrDefault(2))
+                    mode = new RoadMode();
+                else
+                    mode = new AerialMode(true);
+
+                return mode;
+            }
+        }
+        
+        #endregion Properties
+
+        #region Constructor
+
+        [ImportingConstructor]
+        public MapViewModel(IEventAggregator eventAggregator)
+        {
+            _locationConverter = new LocationConverter();
+            _mapModes = new Dictionary<string, MapMode>();
+
+            _pinMouseOverCommand = new DelegateCommand<object>(p => PinMouseOver(p), p => CanPinMouseOver());
+            _mapNavigationCommand = new DelegateCommand<string>(cmd => MapNavigate(cmd), cmd => CanMapNavigate());
+
+            _eventAggregator = eventAggregator;
+            _earthquakeLocations = new ObservableCollection<Earthquake>();
+
+            _defaultLocation = (Location)_locationConverter.ConvertFrom("51.474007, -0.10986");
+            SetEarthquakeLocations();
+
+            _eventAggregator.GetEvent<RefreshEvent>().Subscribe(s => Refresh(s));
+        }
+
+
+        private void SetEarthquakeLocations()
+        {
+            _eventAggregator.GetEvent<StatusUpdatedEvent>().Publish("Updating Quake locations...");
+
+            System.Threading.Tasks.Task.Factory.StartNew(() => FindEarthquakes()).ContinueWith(t =>
+                {
+                    var statusMsg = "Idle...";
+                    if (t.IsFaulted)
+                        statusMsg = "Error getting quake events";
+                    _eventAggregator.GetEvent<StatusUpdatedEvent>().Publish(statusMsg);                           
+                });
+        }
+        #endregion
+
+        #region Command Methods
+
+        private void PinMouseOver(object p)
+        {
+            if (p is Earthquake)
+                SelectedQuake = (Earthquake)p;
+            else
+                SelectedQuake = null;
+        }
+        private static bool CanPinMouseOver()
+        {
+            return true;
+        }
+
+        private void MapNavigate(string direction)
+        {
+            Location loc = new Location();
+            loc.Longitude = _location.Longitude;
+            loc.Latitude = _location.Latitude;
+
+            switch(direction.ToUpper())
+            {
+                case "RIGHT":
+                    loc.Longitude += 10.0;                
+                    break;
+                case "LEFT":                
+                    loc.Longitude -= 10.0;                
+                    break;
+                case "UP":                
+                    loc.Latitude += 10.0;                
+                    break;
+                case "DOWN":                
+                    loc.Latitude -= 10.0;                
+                    break;
+                default:
+                    loc.Latitude = _defaultLocation.Latitude;
+                    loc.Longitude = _defaultLocation.Longitude;
+                    break;
+            }
+
+            MapCentreLocation = loc;
+        }
+        private static bool CanMapNavigate()
+        {
+            return true;
+        }
+
+        #endregion
+
+        #region Event Handlers
+
+        /// <summary>
+        /// Refreshes page data.
+        /// </summary>
+        private void Refresh(string param)
+        {
+            if (param == "Refresh")                
+                SetEarthquakeLocations();
+        }
+
+        #endregion
+
+        private void FindEarthquakes()
+        {
+            var mapData = new MapModel(new USGSRepository());
+            mapData.GetEarthquakeData().ForEach(quake =>
+            {
+                if (!EarthquakeLocations.Contains(quake))
+                {
+                    Application.Current.Dispatcher.BeginInvoke(new Action<object>(q => EarthquakeLocations.Add((Earthquake)q)), quake);
+                }
+            });
+        }
+    }
+}
