@@ -7,6 +7,10 @@ namespace EarthQuake.MapModule
     using EarthQuake.Infrastructure;
     using EarthQuake.Shared;
 
+    /// <summary>
+    /// Wraps an earthquake repository for the view model. The map view model builds its own
+    /// instance with a USGSRepository.
+    /// </summary>
     [Export]
     public class MapModel
     {
@@ -22,6 +26,7 @@ namespace EarthQuake.MapModule
         public List<Earthquake> GetEarthquakeData()
         {
             var data = new List<Earthquake>();
+            // Without a repository the result is an empty list, never null.
             if (_earthquakeRepository != null)
                 data.AddRange(_earthquakeRepository.FindAll().AsEnumerable());
             return data;

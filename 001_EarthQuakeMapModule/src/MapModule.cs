@@ -9,6 +9,9 @@ namespace EarthQuake.MapModule
 
     using EarthQuake.MapModule.Views;
 
+    /// <summary>
+    /// Loaded as soon as it is available. MEF fills _regionManager before Initialize runs.
+    /// </summary>
     [ModuleExport(typeof(MapModule), InitializationMode = InitializationMode.WhenAvailable)]
     public class MapModule : IModule
     {
@@ -19,6 +22,8 @@ namespace EarthQuake.MapModule
 
         public void Initialize()
         {
+            // Registers the view type so that MapView is created whenever a region named
+            // "MapRegion" appears.
             _regionManager.RegisterViewWithRegion("MapRegion", typeof(MapView));
         }
     }

@@ -1,7 +1,10 @@
 namespace EarthQuake.MapModule {
+    
+    
     [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
+    [global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Advanced)]
     [global::System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "10.0.0.0")]
-    internal sealed class MySettings : global::System.Configuration.ApplicationSettingsBase {
+    internal sealed partial class MySettings : global::System.Configuration.ApplicationSettingsBase {
         
         private static MySettings defaultInstance = ((MySettings)(global::System.Configuration.ApplicationSettingsBase.Synchronized(new MySettings())));
         
@@ -15,8 +18,7 @@ namespace EarthQuake.MapModule {
 
 namespace EarthQuake.MapModule.My {
     
-    
-    [global::Microsoft.VisualBasic.HideModuleNameAttribute()]
+    [global::Microsoft.VisualBasic.HideModuleName()]
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
     [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
     internal static class MySettingsProperty {

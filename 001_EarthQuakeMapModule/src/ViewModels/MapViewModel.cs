@@ -18,6 +18,9 @@ namespace EarthQuake.MapModule.ViewModels
     using EarthQuake.Infrastructure.Events.Composite;
     using EarthQuake.Shared;
     
+    /// <summary>
+    /// Shared part, so all importers get the same view model and the same pin collection.
+    /// </summary>
     [PartCreationPolicy(CreationPolicy.Shared)]
     [Export(typeof(MapViewModel))]
     public class MapViewModel : ViewModelBase
@@ -68,6 +71,7 @@ namespace EarthQuake.MapModule.ViewModels
         {
             get 
             { 
+                // An unset centre falls back to the default location and keeps it from then on.
                 if(_location == null)
                     _location = _defaultLocation;
 
@@ -76,6 +80,8 @@ namespace EarthQuake.MapModule.ViewModels
             set 
             { 
                 _location = value;
+
+                //publish event that the map has been updated
                 _eventAggregator.GetEvent<LocationUpdatedEvent>().Publish(new MapLocation() { Latitude = value.Latitude, Longitude = value.Longitude });
 
                 RaisePropertyChanged("MapCentreLocation");
@@ -86,9 +92,11 @@ namespace EarthQuake.MapModule.ViewModels
         {
             get 
             {
+                // A zoom below 1, including the initial 0, is replaced by 5.
                 if( (_zoomLevel < 1))
                     _zoomLevel = 5;
 
+                // Rounded up to a whole level, so a stored 5.2 is reported as 6.
                 return Math.Ceiling(_zoomLevel);
             }
             set 
@@ -105,6 +113,9 @@ namespace EarthQuake.MapModule.ViewModels
 
         public IEnumerable<string> MapModes
         {
+            // The MapMode getter maps these entries by position: index 1 gives aerial without
+            // labels and index 2 gives road. Reordering or renaming them changes the style
+            // shown.
             get { return new[] { "Aerial With Lables", "Aerial", "Road" }; }
         }
 
@@ -121,6 +132,8 @@ namespace EarthQuake.MapModule.ViewModels
             {
                 _selectedMapMode = value;
                 RaisePropertyChanged("SelectedMapMode");
+                // MapMode is derived from this selection, so bindings to it must be told it
+                // changed too.
                 RaisePropertyChanged("MapMode");
             }
         }
@@ -136,6 +149,7 @@ namespace EarthQuake.MapModule.ViewModels
             { 
                 _selectedQuake = value;
                 RaisePropertyChanged("SelectedQuake");
+                // The popup's open state is derived from the selection.
                 RaisePropertyChanged("IsQuakeDetailPopupOpen");
             }
         }
@@ -153,6 +167,9 @@ namespace EarthQuake.MapModule.ViewModels
             {
                 MapMode mode;
                 var selectedMode = SelectedMapMode;
+
+                // Any selection other than entries 1 and 2, including null, gives aerial with
+                // labels.
 
                 if (selectedMode == MapModes.ElementAtOrDefault(1))
                     mode = new AerialMode(false);
@@ -180,20 +197,31 @@ namespace EarthQuake.MapModule.ViewModels
 
             _eventAggregator = eventAggregator;
             _earthquakeLocations = new ObservableCollection<Earthquake>();
+            // The centre used when none is set, and the target of any unrecognised navigation
+            // command.
 
             _defaultLocation = (Location)_locationConverter.ConvertFrom("51.474007, -0.10986");
+            //Get the earthquake locations
             SetEarthquakeLocations();
 
+            // Only the payload "Refresh" triggers a reload. Other payloads are ignored.
             _eventAggregator.GetEvent<RefreshEvent>().Subscribe(s => Refresh(s));
         }
 
 
+        /// <summary>
+        /// Publishes a loading status, then fetches quakes on a background task. Existing pins are
+        /// never removed; a reload only adds quakes not already in the collection.
+        /// </summary>
         private void SetEarthquakeLocations()
         {
             _eventAggregator.GetEvent<StatusUpdatedEvent>().Publish("Updating Quake locations...");
 
+            //Now get the quakes asynchrnously
             System.Threading.Tasks.Task.Factory.StartNew(() => FindEarthquakes()).ContinueWith(t =>
                 {
+                    // The status ends as "Idle..." unless the task threw. A failed download inside
+                    // FindAll returns an empty list, so it still ends as idle.
                     var statusMsg = "Idle...";
                     if (t.IsFaulted)
                         statusMsg = "Error getting quake events";
@@ -206,6 +234,8 @@ namespace EarthQuake.MapModule.ViewModels
 
         private void PinMouseOver(object p)
         {
+            // Anything that is not an Earthquake, including null, clears the selection and so
+            // closes the detail popup.
             if (p is Earthquake)
                 SelectedQuake = (Earthquake)p;
             else
@@ -222,6 +252,8 @@ namespace EarthQuake.MapModule.ViewModels
             loc.Longitude = _location.Longitude;
             loc.Latitude = _location.Latitude;
 
+            // Direction names are matched ignoring case. Each step moves the centre by 10 degrees,
+            // e.g. "left" from longitude -0.1 gives -10.1.
             switch(direction.ToUpper())
             {
                 case "RIGHT":
@@ -236,6 +268,7 @@ namespace EarthQuake.MapModule.ViewModels
                 case "DOWN":                
                     loc.Latitude -= 10.0;                
                     break;
+                // Any other string recentres the map on the default location.
                 default:
                     loc.Latitude = _defaultLocation.Latitude;
                     loc.Longitude = _defaultLocation.Longitude;
@@ -267,10 +300,15 @@ namespace EarthQuake.MapModule.ViewModels
         private void FindEarthquakes()
         {
             var mapData = new MapModel(new USGSRepository());
+
+            // This runs off the UI thread. Each add is queued to the dispatcher because the
+            // bound ObservableCollection must be changed on the UI thread.
             mapData.GetEarthquakeData().ForEach(quake =>
             {
+                //Check the collection does not ready contain the quake
                 if (!EarthquakeLocations.Contains(quake))
                 {
+                    //call the dispatcher to add the new record to the ObservableCollection. 
                     Application.Current.Dispatcher.BeginInvoke(new Action<object>(q => EarthquakeLocations.Add((Earthquake)q)), quake);
                 }
             });

@@ -3,9 +3,8 @@ namespace EarthQuake.MapModule.Views {
     /// <summary>
     /// Interaction logic for Map.xaml
     /// </summary>
-    [global::System.ComponentModel.Composition.Export()]
     [global::System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0")]
-    public class MapView : global::System.Windows.Controls.UserControl, global::System.Windows.Markup.IComponentConnector {
+    public partial class MapView : global::System.Windows.Controls.UserControl, global::System.Windows.Markup.IComponentConnector {
         
         #pragma warning disable 1591
         
@@ -31,18 +30,6 @@ namespace EarthQuake.MapModule.Views {
         
         #pragma warning restore 1591
 
-        [global::System.ComponentModel.Composition.ImportingConstructor]
-        public MapView() {
-            this.InitializeComponent();
-        }
-
-        [global::System.ComponentModel.Composition.Import()]
-        private EarthQuake.MapModule.ViewModels.MapViewModel ViewModel {
-            set {
-                this.DataContext = value;
-            }
-        }
-        
         internal virtual global::EarthQuake.MapModule.Views.MapView WorldMapView {
             [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
             [global::System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Design", "CA1033:InterfaceMethodsShouldBeCallableByChildTypes", Justification="Need to extend from UserControl")]
