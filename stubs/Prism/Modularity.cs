@@ -36,3 +36,36 @@ namespace Microsoft.Practices.Prism.MefExtensions.Modularity
         public InitializationMode InitializationMode { get; set; }
     }
 }
+
+namespace Microsoft.Practices.Prism.Modularity
+{
+    using System;
+    using System.Collections.Generic;
+    using System.Collections.Specialized;
+    using System.Configuration;
+    using System.Linq;
+
+    public interface IModuleCatalog
+    {
+        /// <summary>The types of the modules to initialise, in their order.</summary>
+        IEnumerable<Type> Modules { get; }
+    }
+
+    /// <summary>
+    /// Lists the modules of the "modules" section of the application's configuration file: each entry's
+    /// value is a module's type name with its assembly ("Namespace.Module, Assembly").
+    /// </summary>
+    public class ConfigurationModuleCatalog : IModuleCatalog
+    {
+        public IEnumerable<Type> Modules
+        {
+            get
+            {
+                var section = (NameValueCollection)ConfigurationManager.GetSection("modules");
+                if (section == null)
+                    return Enumerable.Empty<Type>();
+                return section.AllKeys.Select(name => Type.GetType(section[name], true)).ToList();
+            }
+        }
+    }
+}
