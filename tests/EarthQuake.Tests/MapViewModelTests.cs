@@ -20,17 +20,17 @@ namespace EarthQuake.Tests
     {
         private readonly EventAggregator _eventAggregator = new EventAggregator();
         private readonly BlockingCollection<string> _statuses = new BlockingCollection<string>();
-        private readonly MapViewModel _viewModel;
+        // An empty feed: a quake would be added through the WPF dispatcher, which cannot load here.
+        private const string EmptyFeed = "{\"type\":\"FeatureCollection\",\"features\":[]}";
 
-        public MapViewModelTests()
+        private MapViewModel Start(string feed)
         {
-            // An empty feed: a quake would be added through the WPF dispatcher, which cannot load here.
-            LoopbackFeed.Serve("{\"type\":\"FeatureCollection\",\"features\":[]}");
+            LoopbackFeed.Serve(feed);
             _eventAggregator.GetEvent<StatusUpdatedEvent>().Subscribe(_statuses.Add);
 
             var container = new CompositionContainer(new TypeCatalog(typeof(MapViewModel)));
             container.ComposeExportedValue<IEventAggregator>(_eventAggregator);
-            _viewModel = container.GetExportedValue<MapViewModel>();
+            return container.GetExportedValue<MapViewModel>();
         }
 
         private string NextStatus()
@@ -43,14 +43,26 @@ namespace EarthQuake.Tests
         [Fact]
         public void Start_LoadsTheFeedReportingUpdatingThenIdle()
         {
+            var viewModel = Start(EmptyFeed);
             Assert.Equal("Updating Quake locations...", NextStatus());
             Assert.Equal("Idle...", NextStatus());
-            Assert.Empty(_viewModel.EarthquakeLocations);
+            Assert.Empty(viewModel.EarthquakeLocations);
+        }
+
+        [Fact]
+        public void Start_ReportsAnErrorWhenAddingTheQuakesThrows()
+        {
+            // No WPF application runs here, so handing a quake to the dispatcher throws.
+            Start(@"{""features"":[{""id"":""ak0123"",""properties"":{""mag"":4.5,""place"":""Alaska"",""time"":1700000000000,""url"":""/e""},""geometry"":{""coordinates"":[-151.75,59.9,35.2]}}]}");
+
+            Assert.Equal("Updating Quake locations...", NextStatus());
+            Assert.Equal("Error getting quake events", NextStatus());
         }
 
         [Fact]
         public void RefreshEvent_ReloadsOnRefreshAlone()
         {
+            Start(EmptyFeed);
             NextStatus();
             NextStatus();
 
@@ -66,26 +78,27 @@ namespace EarthQuake.Tests
         [Fact]
         public void MapNavigationCommand_MovesTenDegreesOrRecentresAndPublishesEachMove()
         {
+            var viewModel = Start(EmptyFeed);
             var published = new List<MapLocation>();
             _eventAggregator.GetEvent<LocationUpdatedEvent>().Subscribe(published.Add);
-            var start = _viewModel.MapCentreLocation;
+            var start = viewModel.MapCentreLocation;
             Assert.Equal(51.474007, start.Latitude);
             Assert.Equal(-0.10986, start.Longitude);
 
-            _viewModel.MapNavigationCommand.Execute("Left");
-            Assert.Equal(-10.10986, _viewModel.MapCentreLocation.Longitude, 6);
-            _viewModel.MapNavigationCommand.Execute("up");
-            Assert.Equal(61.474007, _viewModel.MapCentreLocation.Latitude, 6);
-            _viewModel.MapNavigationCommand.Execute("RIGHT");
-            _viewModel.MapNavigationCommand.Execute("Right");
-            Assert.Equal(9.89014, _viewModel.MapCentreLocation.Longitude, 6);
-            _viewModel.MapNavigationCommand.Execute("Down");
-            _viewModel.MapNavigationCommand.Execute("Down");
-            Assert.Equal(41.474007, _viewModel.MapCentreLocation.Latitude, 6);
+            viewModel.MapNavigationCommand.Execute("Left");
+            Assert.Equal(-10.10986, viewModel.MapCentreLocation.Longitude, 6);
+            viewModel.MapNavigationCommand.Execute("up");
+            Assert.Equal(61.474007, viewModel.MapCentreLocation.Latitude, 6);
+            viewModel.MapNavigationCommand.Execute("RIGHT");
+            viewModel.MapNavigationCommand.Execute("Right");
+            Assert.Equal(9.89014, viewModel.MapCentreLocation.Longitude, 6);
+            viewModel.MapNavigationCommand.Execute("Down");
+            viewModel.MapNavigationCommand.Execute("Down");
+            Assert.Equal(41.474007, viewModel.MapCentreLocation.Latitude, 6);
 
-            _viewModel.MapNavigationCommand.Execute("Home");
-            Assert.Equal(51.474007, _viewModel.MapCentreLocation.Latitude);
-            Assert.Equal(-0.10986, _viewModel.MapCentreLocation.Longitude);
+            viewModel.MapNavigationCommand.Execute("Home");
+            Assert.Equal(51.474007, viewModel.MapCentreLocation.Latitude);
+            Assert.Equal(-0.10986, viewModel.MapCentreLocation.Longitude);
 
             Assert.Equal(7, published.Count);
             Assert.Equal(41.474007, published[5].Latitude, 6);
@@ -96,51 +109,54 @@ namespace EarthQuake.Tests
         [Fact]
         public void ZoomLevel_BelowOneBecomesFiveAndIsReportedRoundedUp()
         {
-            Assert.Equal(5, _viewModel.ZoomLevel);
+            var viewModel = Start(EmptyFeed);
+            Assert.Equal(5, viewModel.ZoomLevel);
 
-            _viewModel.ZoomLevel = 7.2;
-            Assert.Equal(8, _viewModel.ZoomLevel);
+            viewModel.ZoomLevel = 7.2;
+            Assert.Equal(8, viewModel.ZoomLevel);
 
-            _viewModel.ZoomLevel = 0.5;
-            Assert.Equal(5, _viewModel.ZoomLevel);
+            viewModel.ZoomLevel = 0.5;
+            Assert.Equal(5, viewModel.ZoomLevel);
         }
 
         [Fact]
         public void MapMode_FollowsTheSelectedEntryOfMapModes()
         {
-            var modes = _viewModel.MapModes.ToList();
-            Assert.Equal(modes[0], _viewModel.SelectedMapMode);
-            Assert.True(Assert.IsType<AerialMode>(_viewModel.MapMode).Labels);
+            var viewModel = Start(EmptyFeed);
+            var modes = viewModel.MapModes.ToList();
+            Assert.Equal(modes[0], viewModel.SelectedMapMode);
+            Assert.True(Assert.IsType<AerialMode>(viewModel.MapMode).Labels);
 
-            _viewModel.SelectedMapMode = modes[1];
-            Assert.False(Assert.IsType<AerialMode>(_viewModel.MapMode).Labels);
+            viewModel.SelectedMapMode = modes[1];
+            Assert.False(Assert.IsType<AerialMode>(viewModel.MapMode).Labels);
 
-            _viewModel.SelectedMapMode = modes[2];
-            Assert.IsType<RoadMode>(_viewModel.MapMode);
+            viewModel.SelectedMapMode = modes[2];
+            Assert.IsType<RoadMode>(viewModel.MapMode);
 
-            _viewModel.SelectedMapMode = modes[0];
-            Assert.True(Assert.IsType<AerialMode>(_viewModel.MapMode).Labels);
+            viewModel.SelectedMapMode = modes[0];
+            Assert.True(Assert.IsType<AerialMode>(viewModel.MapMode).Labels);
         }
 
         [Fact]
         public void PinMouseOverCommand_SelectsAQuakeAndAnythingElseClearsIt()
         {
+            var viewModel = Start(EmptyFeed);
             var quake = new Earthquake("ak0123") { Title = "12km N of Anchor Point, Alaska" };
             var changed = new List<string>();
-            _viewModel.PropertyChanged += (sender, e) => changed.Add(e.PropertyName);
+            viewModel.PropertyChanged += (sender, e) => changed.Add(e.PropertyName);
 
-            _viewModel.PinMouseOverCommand.Execute(quake);
-            Assert.Same(quake, _viewModel.SelectedQuake);
-            Assert.True(_viewModel.IsQuakeDetailPopupOpen);
+            viewModel.PinMouseOverCommand.Execute(quake);
+            Assert.Same(quake, viewModel.SelectedQuake);
+            Assert.True(viewModel.IsQuakeDetailPopupOpen);
             Assert.Contains("IsQuakeDetailPopupOpen", changed);
 
-            _viewModel.PinMouseOverCommand.Execute("ak0123");
-            Assert.Null(_viewModel.SelectedQuake);
-            Assert.False(_viewModel.IsQuakeDetailPopupOpen);
+            viewModel.PinMouseOverCommand.Execute("ak0123");
+            Assert.Null(viewModel.SelectedQuake);
+            Assert.False(viewModel.IsQuakeDetailPopupOpen);
 
-            _viewModel.PinMouseOverCommand.Execute(quake);
-            _viewModel.PinMouseOverCommand.Execute(null);
-            Assert.False(_viewModel.IsQuakeDetailPopupOpen);
+            viewModel.PinMouseOverCommand.Execute(quake);
+            viewModel.PinMouseOverCommand.Execute(null);
+            Assert.False(viewModel.IsQuakeDetailPopupOpen);
         }
     }
 }
