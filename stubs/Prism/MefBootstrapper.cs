@@ -72,9 +72,10 @@ namespace Microsoft.Practices.Prism.MefExtensions
             return new RegionAdapterMappings();
         }
 
+        /// <summary>The regions here have no behaviours to configure, so there is no factory.</summary>
         protected virtual IRegionBehaviorFactory ConfigureDefaultRegionBehaviors()
         {
-            return new RegionBehaviorFactory();
+            return null;
         }
 
         /// <summary>Initialises, in the catalog's order, each listed module exported to be loaded when available.</summary>

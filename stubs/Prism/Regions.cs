@@ -96,8 +96,4 @@ namespace Microsoft.Practices.Prism.Regions
     public interface IRegionBehaviorFactory
     {
     }
-
-    public class RegionBehaviorFactory : IRegionBehaviorFactory
-    {
-    }
 }
