@@ -301,16 +301,17 @@ namespace EarthQuake.MapModule.ViewModels
         {
             var mapData = new MapModel(new USGSRepository());
 
-            // This runs off the UI thread. Each add is queued to the dispatcher because the
-            // bound ObservableCollection must be changed on the UI thread.
+            // This runs off the UI thread. Each add, with its check, is queued to the dispatcher
+            // because the bound ObservableCollection must be read and changed on the UI thread.
             mapData.GetEarthquakeData().ForEach(quake =>
             {
-                //Check the collection does not ready contain the quake
-                if (!EarthquakeLocations.Contains(quake))
+                //call the dispatcher to add the new record to the ObservableCollection. 
+                Application.Current.Dispatcher.BeginInvoke(new Action<object>(q =>
                 {
-                    //call the dispatcher to add the new record to the ObservableCollection. 
-                    Application.Current.Dispatcher.BeginInvoke(new Action<object>(q => EarthquakeLocations.Add((Earthquake)q)), quake);
-                }
+                    //Check the collection does not ready contain the quake
+                    if (!EarthquakeLocations.Contains((Earthquake)q))
+                        EarthquakeLocations.Add((Earthquake)q);
+                }), quake);
             });
         }
     }
