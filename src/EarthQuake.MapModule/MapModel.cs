@@ -28,7 +28,7 @@ namespace EarthQuake.MapModule
             var data = new List<Earthquake>();
             // Without a repository the result is an empty list, never null.
             if (_earthquakeRepository != null)
-                data.AddRange(_earthquakeRepository.FindAll().AsEnumerable());
+                data.AddRange(_earthquakeRepository.FindAll());
             return data;
         }
     }

@@ -70,7 +70,7 @@ namespace EarthQuake.MapModule
         public Earthquake FindById(string id)
         {
             // The id match ignores case. The result is null when no quake has that id.
-            return (FindAll().Where(q => q.Id.ToLower() == id.ToLower()).Select(q => q)).FirstOrDefault();
+            return FindAll().Where(q => q.Id.ToLower() == id.ToLower()).FirstOrDefault();
         }
         #endregion
     }

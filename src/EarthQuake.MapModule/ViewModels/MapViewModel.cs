@@ -93,7 +93,7 @@ namespace EarthQuake.MapModule.ViewModels
             get 
             {
                 // A zoom below 1, including the initial 0, is replaced by 5.
-                if( (_zoomLevel < 1))
+                if (_zoomLevel < 1)
                     _zoomLevel = 5;
 
                 // Rounded up to a whole level, so a stored 5.2 is reported as 6.
