@@ -69,18 +69,14 @@ Public Class Bootstrapper
 
         ' The base mappings are returned unchanged, so only the standard region adapters
         ' apply.
-        Dim regionAdapterMappings As RegionAdapterMappings = MyBase.ConfigureRegionAdapterMappings()
-
-        Return regionAdapterMappings
+        Return MyBase.ConfigureRegionAdapterMappings()
 
     End Function
 
     Protected Overrides Function ConfigureDefaultRegionBehaviors() As IRegionBehaviorFactory
 
         ' The base behaviours are returned unchanged.
-        Dim defaultRegionBehaviors As IRegionBehaviorFactory = MyBase.ConfigureDefaultRegionBehaviors()
-
-        Return defaultRegionBehaviors
+        Return MyBase.ConfigureDefaultRegionBehaviors()
     End Function
 
 
