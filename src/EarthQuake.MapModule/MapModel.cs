@@ -2,7 +2,6 @@ namespace EarthQuake.MapModule
 {
     using System.ComponentModel.Composition;
     using System.Collections.Generic;
-    using System.Linq;
 
     using EarthQuake.Infrastructure;
     using EarthQuake.Shared;
